@@ -84,11 +84,9 @@ Public Class Calculation2D
         Public EnPoint As PointType2
 
         Sub New(point_nm As Integer)
-            ' PointNm is still 0 at this point, so StPoint and EnPoint get one-entry arrays
-            ' whatever point_nm is.
+            PointNm = point_nm
             StPoint = New PointType2(PointNm)
             EnPoint = New PointType2(PointNm)
-            PointNm = point_nm
             ReDim X1(PointNm)
             ReDim Y1(PointNm)
             ReDim X2(PointNm)
@@ -233,7 +231,11 @@ Public Class Calculation2D
         stLine.EnPoint.ptX = X2
         stLine.EnPoint.ptY = Y2
 
-        Dim objLine As LineType
+        Dim objLine As New LineType
+        objLine.StPoint.ptX = X1
+        objLine.StPoint.ptY = Y1
+        objLine.EnPoint.ptX = X2
+        objLine.EnPoint.ptY = Y2
         Return objLine
     End Function
 

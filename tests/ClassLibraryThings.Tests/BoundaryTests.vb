@@ -70,6 +70,21 @@ Public Class BoundaryTests
     End Sub
 
     <Fact>
+    Public Sub CoordinateArrays_HoldIndicesZeroToPointCount()
+        Dim edges As New Calculation2D.LineType2(3)
+        Assert.Equal(3, edges.GetPointNm)
+        edges.StPoint.ptX(3) = 1.5
+        edges.EnPoint.ptY(3) = 2.5
+        ' The Integer indexers round halves to even.
+        Assert.Equal({2, 2}, {edges.StPoint(3), edges.EnPoint.YVal(3)})
+        edges(3) = 7
+        edges.Y1Val(3) = 8
+        edges.X2Val(3) = 9
+        edges.Y2Val(3) = 10
+        Assert.Equal({7.0, 8.0, 9.0, 10.0}, {edges.X1(3), edges.Y1(3), edges.X2(3), edges.Y2(3)})
+    End Sub
+
+    <Fact>
     Public Sub OffsetOutlineCheck_FollowsWinding()
         Fill({0, 10000, 10000, 0}, {0, 0, 10000, 10000})
         Assert.False(c.ChckLine())

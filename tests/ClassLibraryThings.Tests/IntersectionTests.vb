@@ -95,6 +95,7 @@ Public Class IntersectionTests
     Public Sub IntersectionOfTwoLines()
         AssertNear({1, 1, 1, 1}, c.LineIntSec(0, 0, 2, 2, 0, 2, 2, 0))
         AssertNear(1, 1, c.LineIntSecC(0, 0, 2, 2, 0, 2, 2, 0))
+        AssertNear(1, 1, c.LineIntSecCC(c.MakeLine(0, 0, 2, 2), c.MakeLine(0, 2, 2, 0)))
     End Sub
 
     <Fact>

@@ -82,11 +82,14 @@ Public Class SegmentTests
     Public Sub ParallelOffset_RightAndLeft()
         AssertNear({4, -3, 7, 1}, c.VecParaMoveRight(0, 0, 3, 4, 5))
         AssertNear({-4, 3, -1, 7}, c.VecParaMoveLeft(0, 0, 3, 4, 5))
-        c.MakeLine(0, 0, 3, 4)
+        Dim made = c.MakeLine(0, 0, 3, 4)
         Dim r = c.VecParaMoveRightC(5)
         AssertNear({4, -3, 7, 1}, {r.StPoint.ptX, r.StPoint.ptY, r.EnPoint.ptX, r.EnPoint.ptY})
         Dim l = c.VecParaMoveLeftC(5)
         AssertNear({-4, 3, -1, 7}, {l.StPoint.ptX, l.StPoint.ptY, l.EnPoint.ptX, l.EnPoint.ptY})
+        ' The returned line is its own object: a later MakeLine does not move it.
+        c.MakeLine(1, 1, 2, 2)
+        AssertNear({0, 0, 3, 4}, {made.StPoint.ptX, made.StPoint.ptY, made.EnPoint.ptX, made.EnPoint.ptY})
     End Sub
 
     <Fact>
