@@ -505,12 +505,14 @@ Public Class Calculation2D
                                     ByVal R As Double) As Double()
         Dim PointX, PointY As Double
         Dim Result(1) As Double
+        AnyPnt.ptX = AnyX
+        AnyPnt.ptY = AnyY
 
         PointX = X1 - AnyPnt.ptX
         PointY = Y1 - AnyPnt.ptY
 
-        Result(0) = X1 * Math.Cos(R) - Y1 * Math.Sin(R) + AnyPnt.ptX
-        Result(1) = X1 * Math.Sin(R) + Y1 * Math.Cos(R) + AnyPnt.ptY
+        Result(0) = PointX * Math.Cos(R) - PointY * Math.Sin(R) + AnyPnt.ptX
+        Result(1) = PointX * Math.Sin(R) + PointY * Math.Cos(R) + AnyPnt.ptY
 
         Return Result
     End Function
@@ -522,13 +524,15 @@ Public Class Calculation2D
                                     ByVal R As Double) As Double()
         Dim PointX, PointY As Double
         Dim Result(1) As Double
+        AnyPnt.ptX = AnyX
+        AnyPnt.ptY = AnyY
 
         PointX = X1 - AnyPnt.ptX
         PointY = Y1 - AnyPnt.ptY
 
         R = R * -1
-        Result(0) = X1 * Math.Cos(R) - Y1 * Math.Sin(R) + AnyPnt.ptX
-        Result(1) = X1 * Math.Sin(R) + Y1 * Math.Cos(R) + AnyPnt.ptY
+        Result(0) = PointX * Math.Cos(R) - PointY * Math.Sin(R) + AnyPnt.ptX
+        Result(1) = PointX * Math.Sin(R) + PointY * Math.Cos(R) + AnyPnt.ptY
 
         Return Result
     End Function
@@ -541,10 +545,12 @@ Public Class Calculation2D
                                ByVal AnyY As Double,
                                ByVal vctX As Double,
                                ByVal vctY As Double) As PointType
-        ' Rotates about the AnyPnt property, which must hold the pivot before the call. AnyPnt =
-        ' (1,1), point (2,1) and (vctX, vctY) = (0,1) give (1,2).
+        ' Rotates about the pivot (AnyX, AnyY), which stays in the AnyPnt property after the call.
+        ' Pivot (1,1), point (2,1) and (vctX, vctY) = (0,1) give (1,2).
         Dim PointX, PointY As Double
         PntVctRttnAnyC = New PointType
+        AnyPnt.ptX = AnyX
+        AnyPnt.ptY = AnyY
 
         PointX = X1 - AnyPnt.ptX
         PointY = Y1 - AnyPnt.ptY

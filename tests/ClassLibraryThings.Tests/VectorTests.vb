@@ -43,6 +43,15 @@ Public Class VectorTests
     End Sub
 
     <Fact>
+    Public Sub RotatePointAboutPivot()
+        AssertNear({1, 2}, New Calculation2D().PntVctRttnOrgnC(2, 1, 1, 1, Math.PI / 2))
+        AssertNear({1, 0}, New Calculation2D().PntVctRttnOrgnWC(2, 1, 1, 1, Math.PI / 2))
+        AssertNear(1, 2, New Calculation2D().PntVctRttnAnyC(2, 1, 1, 1, 0, 1))
+        AssertNear({1, 3}, c.PntVctRttnOrgnC(5, 3, 3, 3, Math.PI))
+        AssertNear(3, 3, c.AnyPnt)
+    End Sub
+
+    <Fact>
     Public Sub VecDirection_CodesQuadrantsAxesAndCoincidentPoints()
         Assert.Equal(2.0F, c.VecDirection(0, 0, -1, 1))
         Assert.Equal(0.5F, c.VecDirection(0, 0, 1, 0))
