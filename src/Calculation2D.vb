@@ -257,17 +257,20 @@ Public Class Calculation2D
     Public Function GetAcos(c As Double) As Double
         Dim acos As Double
         ' Equals Acos(c) for 0 < c ≤ 1; c = 0.5 gives Atan(√3) = π/3. The sign of c is lost in c²,
-        ' so -0.5 also gives π/3. c = 0 reaches π/2 through an infinite intermediate.
+        ' so negative c takes π minus that: -0.5 gives 2π/3. c = 0 reaches π/2 through an infinite
+        ' intermediate.
         acos = Math.Atan(Math.Sqrt(1 / c ^ 2 - 1))
+        If c < 0 Then acos = Math.Atan(1) * 4 - acos
         Return acos
     End Function
 
     'Asin
     Public Function GetAsin(S As Double) As Double
         Dim asin As Double
-        ' Equals Asin(|S|); S = 0.5 gives π/6, and S = ±1 reaches π/2 through an infinite
-        ' intermediate.
+        ' Equals Asin(|S|), negated for negative S; S = 0.5 gives π/6, and S = ±1 reaches ±π/2
+        ' through an infinite intermediate.
         asin = Math.Atan(Math.Sqrt(1 / (1 - S ^ 2) - 1))
+        If S < 0 Then asin = -asin
         Return asin
     End Function
 
@@ -612,14 +615,14 @@ Public Class Calculation2D
 
     '!度数法10進法を6進法へ
     Public Function Deg10to6(ByVal K As Double) As Double()
-        ' Each part is floored, so seconds are truncated; 12.51 can come back as 12, 30, 35 when
-        ' rounding leaves the seconds just under 36. Negative input -1.5 gives -2, 30, 0, which
-        ' Deg6to10 turns back into -1.5.
+        ' Each part is floored, so seconds are truncated; the seconds past D are first rounded to
+        ' a millionth, so 12.51 gives 12, 30, 36 and not 35. Negative input -1.5 gives -2, 30, 0,
+        ' which Deg6to10 turns back into -1.5.
         Dim D, M, S As Double
         Dim Result(2) As Double
         D = Math.Floor(K)
-        M = Math.Floor((K - D) * 60)
-        S = Math.Floor(((K - D) * 60 - M) * 60)
+        M = Math.Floor(Math.Round((K - D) * 3600, 6) / 60)
+        S = Math.Floor(Math.Round((K - D) * 3600, 6) - M * 60)
 
         Result(0) = D
         Result(1) = M

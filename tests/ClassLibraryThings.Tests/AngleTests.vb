@@ -8,9 +8,23 @@ Public Class AngleTests
     End Sub
 
     <Fact>
-    Public Sub Deg6to10_AndNegativeDeg10to6_RoundTrip()
+    Public Sub InverseCosineAndSine_KeepTheSign()
+        Assert.Equal(Math.PI / 3, c.GetAcos(0.5), 10)
+        Assert.Equal(2 * Math.PI / 3, c.GetAcos(-0.5), 10)
+        Assert.Equal(Math.PI, c.GetAcos(-1), 10)
+        Assert.Equal(Math.PI / 6, c.GetAsin(0.5), 10)
+        Assert.Equal(-Math.PI / 6, c.GetAsin(-0.5), 10)
+        Assert.Equal(-Math.PI / 2, c.GetAsin(-1), 10)
+    End Sub
+
+    <Fact>
+    Public Sub DegreesMinutesSeconds_BothWays()
         Assert.Equal(12.51, c.Deg6to10(12, 30, 36), 5)
-        AssertNear({-2, 30, 0}, c.Deg10to6(-1.5))
+        Assert.Equal(New Double() {10, 12, 0}, c.Deg10to6(10.2))
+        Assert.Equal(New Double() {12, 30, 36}, c.Deg10to6(12.51))
+        ' Seconds stay whole and truncated; negative input floors the degrees.
+        Assert.Equal(New Double() {12, 30, 36}, c.Deg10to6(12.5101))
+        Assert.Equal(New Double() {-2, 30, 0}, c.Deg10to6(-1.5))
         Assert.Equal(-1.5, c.Deg6to10(-2, 30, 0), 10)
     End Sub
 
