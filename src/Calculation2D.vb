@@ -1540,7 +1540,6 @@ Public Class Calculation2D
                     Result = True
                 End If
             End If
-            Result = True
         End If
 
         Return Result
@@ -3101,8 +3100,8 @@ Public Class Calculation2D
 
         If Y0 = 0 Then 'Y値と点座標Y0が一致していたらそこが答えとなる
 
-            x11 = X0 / 2
-            x22 = X0 / 2
+            x11 = (rd1 ^ 2 - rd2 ^ 2 + X0 ^ 2) / (2 * X0)
+            x22 = (rd1 ^ 2 - rd2 ^ 2 + X0 ^ 2) / (2 * X0)
             y11 = Math.Sqrt(rd1 ^ 2 - x11 ^ 2)
             y22 = -Math.Sqrt(rd1 ^ 2 - x11 ^ 2)
 
@@ -3215,8 +3214,8 @@ Public Class Calculation2D
 
         If Y0 = 0 Then 'Y値と点座標Y0が一致していたらそこが答えとなる
 
-            x11 = X0 / 2
-            x22 = X0 / 2
+            x11 = (rd1 ^ 2 - rd2 ^ 2 + X0 ^ 2) / (2 * X0)
+            x22 = (rd1 ^ 2 - rd2 ^ 2 + X0 ^ 2) / (2 * X0)
             y11 = Math.Sqrt(rd1 ^ 2 - x11 ^ 2)
             y22 = -Math.Sqrt(rd1 ^ 2 - x11 ^ 2)
 

@@ -41,6 +41,13 @@ Public Class IntersectionTests
     End Sub
 
     <Fact>
+    Public Sub JdgLineIntSec2S_CountsSharedEnds_NotParallelOrDistantSegments()
+        Assert.True(c.JdgLineIntSec2S(0, 0, 2, 0, 2, 0, 3, 1))
+        Assert.False(c.JdgLineIntSec2S(0, 0, 1, 0, 0, 5, 1, 5))
+        Assert.False(c.JdgLineIntSec2S(0, 0, 1, 0, 5, 5, 6, 7))
+    End Sub
+
+    <Fact>
     Public Sub JdgLineIntSec3_CollinearOverlapGapAndParallelLines()
         Assert.True(c.JdgLineIntSec3(0, 0, 10, 0, 5, 0, 15, 0))
         Assert.True(c.JdgLineIntSec3(0, 0, 4, 4, 2, 2, 6, 6))
@@ -128,6 +135,10 @@ Public Class IntersectionTests
     Public Sub CircleCircleIntersection()
         AssertNear({3, 4, 3, 4}, c.ArcIntSec(3, 4, 0, 0, 0, 0, 0, 0, 5, 5, 0, 8))
         AssertNear({3, 4, -3, 4}, c.ArcIntSec2(3, 4, 0, 0, 0, 0, 0, 0, 5, 5, 0, 8))
+        ' Second centre on the x axis, with unequal and with equal radii.
+        AssertNear({3, 4, 3, -4}, c.ArcIntSec2(3, 4, 0, 0, 0, 0, 0, 0, 5, Math.Sqrt(32), 7, 0))
+        AssertNear({3, -4, 3, -4}, c.ArcIntSec(3, -4, 0, 0, 0, 0, 0, 0, 5, Math.Sqrt(32), 7, 0))
+        AssertNear({4, 3, 4, -3}, c.ArcIntSec2(4, 3, 0, 0, 0, 0, 0, 0, 5, 5, 8, 0))
     End Sub
 
     <Fact>
