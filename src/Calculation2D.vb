@@ -3473,6 +3473,13 @@ Public Class Calculation2D
                 y11 = 0
                 x22 = 0
                 y22 = 0
+            ElseIf (B ^ 2) - 4 * C * A < 0 Then
+                ' Within k of tangent the root helpers see no real root, so the double root
+                ' -B / 2C, the touching point, is taken.
+                x11 = -B / (2 * C)
+                x22 = x11
+                y11 = a1 * x11 + b1
+                y22 = y11
             Else
                 ' Example: rd1 = 5, P3 = (0, -5), P4 = (5, 0) gives a1 = 1, b1 = -5, C = 2, B =
                 ' -10, A = 0. The roots are x = 5 and x = 0, i.e. points (5, 0) and (0, -5).
@@ -3678,6 +3685,11 @@ Public Class Calculation2D
                 y11 = 0
                 x22 = 0
                 y22 = 0
+            ElseIf (B ^ 2) - 4 * C * A < 0 Then
+                x11 = -B / (2 * C)
+                x22 = x11
+                y11 = a1 * x11 + b1
+                y22 = y11
             Else
                 x11 = PlsSolution(C, B, A)
                 x22 = MnsSolution(C, B, A)

@@ -156,6 +156,9 @@ Public Class IntersectionTests
         AssertNear({0, -5, 0, -5}, c.ArcSegIntSec2(0, 0, 10, -10, 0, -5, 5, 0, 5))
         AssertNear({0, 0, 0, 0}, c.ArcSegIntSec(0, 0, 10, -10, 0, 10, 10, 20, 5))
         AssertNear({0, 0, 0, 0}, c.ArcSegIntSec2(0, 0, 10, -10, 0, 10, 10, 20, 5))
+        ' A line that misses the circle by less than the tolerance takes the touching point.
+        AssertNear({5, 5, 5, 5}, c.ArcSegIntSec(4, 0, 0, 4, 0, 10, 10, 0, Math.Sqrt(49.99995)))
+        AssertNear({5, 5, 5, 5}, c.ArcSegIntSec2(4, 0, 0, 4, 0, 10, 10, 0, Math.Sqrt(49.99995)))
     End Sub
 
     <Fact>
