@@ -313,8 +313,6 @@ Public Class Calculation2D
     ) As Double()
 
         Dim Vector(1) As Double
-        Dim i As Integer
-        Dim objV
         Dim Result(1) As Double
         Dim Hyp As Double
 
@@ -341,9 +339,6 @@ Public Class Calculation2D
     ) As VectorType
 
         Dim Vector(1) As Double
-        Dim i As Integer
-        Dim objV
-        Dim Result(1) As Double
         Dim Hyp As Double
         AxisToUnitC = New VectorType
 
@@ -674,7 +669,6 @@ Public Class Calculation2D
         ' Dot product of P0→P1 and P0→P2.
         Dim i As Integer              'ループ変数
         Dim objV                      'オブジェクト型
-        Dim cnt As Integer
         Dim ax, ay As Double
         Dim bx, by As Double
         Dim V1(1) As Double
@@ -713,7 +707,6 @@ Public Class Calculation2D
         ' Cross product of P0→P1 and P0→P2.
         Dim i As Integer              'ループ変数
         Dim objV                      'オブジェクト型
-        Dim cnt As Integer
         Dim ax, ay As Double
         Dim bx, by As Double
         Dim V1(1) As Double
@@ -746,7 +739,6 @@ Public Class Calculation2D
     Public Function NormalVectorRC(ByVal Vct As VectorType) As VectorType
         ' Right normal (x, y) → (y, -x), same length; (1,0) gives (0,-1). The zero-component
         ' branches give the same values as the general one, with 0 in place of -0.
-        Dim Vector(1) As Double
 
         NormalVectorRC = New VectorType
 
@@ -796,7 +788,6 @@ Public Class Calculation2D
     '法線ベクトル図形左(オフセット)
     Public Function NormalVectorLC(ByVal Vct As VectorType) As VectorType
         ' Left normal (x, y) → (-y, x); (1,0) gives (0,1).
-        Dim Vector(1) As Double
 
         NormalVectorLC = New VectorType
 
@@ -853,7 +844,6 @@ Public Class Calculation2D
         Dim i As Integer              'ループ変数
         Dim objV                      'オブジェクト型
         Dim V1(1) As Double
-        Dim V2(1) As Double
         Dim Result(1) As Double
         Dim ax, ay As Double
         '01
@@ -889,8 +879,6 @@ Public Class Calculation2D
         Dim i As Integer              'ループ変数
         Dim objV                      'オブジェクト型
         Dim V1(1) As Double
-        Dim V2(1) As Double
-        Dim Result(1) As Double
         Dim ax, ay As Double
 
         AdjustLineSegEdgC = New PointType
@@ -927,7 +915,6 @@ Public Class Calculation2D
         Dim i As Integer              'ループ変数
         Dim objV                      'オブジェクト型
         Dim V1(1) As Double
-        Dim V2(1) As Double
         Dim Result(1) As Double
         Dim ax, ay As Double
         '01
@@ -962,8 +949,6 @@ Public Class Calculation2D
         Dim i As Integer              'ループ変数
         Dim objV                      'オブジェクト型
         Dim V1(1) As Double
-        Dim V2(1) As Double
-        Dim Result(1) As Double
         Dim ax, ay As Double
 
         AdjustLineSegEdg2C = New PointType
@@ -1081,7 +1066,6 @@ Public Class Calculation2D
     ) As PointType
         ' Object form of NormalPntToSegLine.
         Dim NewXX1, NewYY1, vctX, vctY As Double
-        Dim Result(1) As Double
         NormalPntToSegLineC = New PointType
 
         vctX = NormalVectorRC(AxisToVectorC(X1, Y1, X2, Y2)).amtX
@@ -1111,9 +1095,7 @@ Public Class Calculation2D
     ) As Double
         ' Perpendicular distance from (pX1, pY1) to the infinite line through P1 and P2, not to
         ' the segment.
-        Dim i As Integer
         Dim oilen, len, cross As Double
-        Dim Result(1) As Double
 
 
         oilen = Math.Sqrt((X2 - X1) ^ 2 + (Y2 - Y1) ^ 2)
@@ -1183,7 +1165,7 @@ Public Class Calculation2D
         ' Same area over the shared boundary, indices 0 to BoundNm.
         Dim x1, y1, y2 As Double
         Dim area As Double
-        Dim P, S, E As Integer
+        Dim P, S As Integer
         Dim stLine As New LineType2(BoundNm)
         For S = 0 To BoundNm
             stLine.X1(S) = stLineX1(S)
@@ -1441,7 +1423,6 @@ Public Class Calculation2D
         ' an end of the other.
         Dim Result As Boolean = False
         Dim ka1, kb1, ka2, kb2, ka3, kb3, ka4, kb4 As Double
-        Dim ka, kb As Double
 
         If (Math.Abs(X1 - X3) < 0.0001 And Math.Abs(Y1 - Y3) < 0.0001) Or (
             Math.Abs(X1 - X4) < 0.0001 And Math.Abs(Y1 - Y4) < 0.0001) Or (
@@ -2573,7 +2554,6 @@ Public Class Calculation2D
         ' Zigzag mark of four points centred on the midpoint of P1-P2. With h = D*√3/4, the outer
         ' points lie on the line h either side of the midpoint; the middle two lie h/2 either side
         ' and D/2 off the line, on opposite sides.
-        Dim Length1, Length2 As Double
         Dim vctX1, vctY1, vctX2, vctY2 As Double
         Dim Result(7) As Double
         Dim CntX, CntY As Double
@@ -2615,7 +2595,6 @@ Public Class Calculation2D
         ' Extends past P2 by L, with the same result as AdjustLineSegEdg2.
         Dim i As Integer              'ループ変数
         Dim objV As Double
-        Dim V1(1) As Double
         Dim V2(1) As Double
         Dim Result(1) As Double
         '01
@@ -2624,7 +2603,6 @@ Public Class Calculation2D
             V2(i) = objV
             i = i + 1
         Next
-        Dim ax, ay As Double
         i = 0
         For Each objV In VectorToUnit(V2(0), V2(1))
             V2(i) = objV
@@ -2734,7 +2712,6 @@ Public Class Calculation2D
 
         Dim Drection As Single
         Dim x1, y1, x2, y2, a, r, XXa, YYa As Double
-        Dim Result(3) As Double
 
         x1 = stLine.StPoint.ptX
         y1 = stLine.StPoint.ptY
@@ -2888,7 +2865,6 @@ Public Class Calculation2D
 
         Dim Drection As Single
         Dim x1, y1, x2, y2, a, r, XXa, YYa As Double
-        Dim Result(3) As Double
 
         x1 = stLine.StPoint.ptX
         y1 = stLine.StPoint.ptY
@@ -2970,15 +2946,9 @@ Public Class Calculation2D
         ByVal R As Double
     ) As Double()
 
-        Dim X11, Y11, X22, Y22, X33, Y33, X44, Y44 As Double
         Dim stLine1 As New LineType
         Dim stLine2 As New LineType
         Dim Result(5) As Double
-
-        X11 = X1
-        Y11 = Y1
-        X22 = X2
-        Y22 = Y2
 
         stLine.StPoint.ptX = X1
         stLine.StPoint.ptY = Y1
@@ -2986,11 +2956,6 @@ Public Class Calculation2D
         stLine.EnPoint.ptY = Y2
 
         stLine1 = VecParaMoveRightC(R)
-
-        X33 = X3
-        Y33 = Y3
-        X44 = X4
-        Y44 = Y4
 
         stLine.StPoint.ptX = X3
         stLine.StPoint.ptY = Y3
@@ -3029,15 +2994,9 @@ Public Class Calculation2D
     ) As Double()
 
         ' Same as LineIntRoundR with both offsets to the left, for the corner on the other side.
-        Dim X11, Y11, X22, Y22, X33, Y33, X44, Y44 As Double
         Dim stLine1 As New LineType
         Dim stLine2 As New LineType
         Dim Result(5) As Double
-
-        X11 = X1
-        Y11 = Y1
-        X22 = X2
-        Y22 = Y2
 
         stLine.StPoint.ptX = X1
         stLine.StPoint.ptY = Y1
@@ -3045,11 +3004,6 @@ Public Class Calculation2D
         stLine.EnPoint.ptY = Y2
 
         stLine1 = VecParaMoveLeftC(R)
-
-        X33 = X3
-        Y33 = Y3
-        X44 = X4
-        Y44 = Y4
 
         stLine.StPoint.ptX = X3
         stLine.StPoint.ptY = Y3
@@ -3311,7 +3265,6 @@ Public Class Calculation2D
         Dim D As Integer
         Dim Result(3) As Double
         Dim A, B, C, a1, b1 As Double
-        Dim x11Len, x22Len As Double
         Dim k As Double
 
         ' Tolerance for matching ends and for near-tangent tests; ArcSegIntSec2 uses 0.1.
@@ -3538,7 +3491,6 @@ Public Class Calculation2D
         Dim D As Integer
         Dim Result(3) As Double
         Dim A, B, C, a1, b1 As Double
-        Dim x11Len, x22Len As Double
         Dim k As Double
         ' Looser than ArcSegIntSec's 0.001, both for snapping ends and for the discriminant.
         k = 0.1
@@ -3737,7 +3689,7 @@ Public Class Calculation2D
         ' edges are read, so LineBoundary and the Bound* setters must run first.
         Dim Result As Boolean
         Dim x11, x12, y12, lx1, ly1, lx2, ly2, X3, Y3, X4, Y4 As Double
-        Dim i, J, vtx, cnt, cntchk, P As Integer
+        Dim i, J, cnt, cntchk, P As Integer
         Dim Result2(3) As Double
 
         Result = False
@@ -3875,7 +3827,6 @@ Public Class Calculation2D
         Dim Result As Boolean
         Dim x11, x12, y12, lx1, ly1, lx2, ly2 As Double
         Dim i, cnt, P As Integer
-        Dim Result2(3) As Double
 
         Result = False
         P = BoundNm
@@ -3956,9 +3907,6 @@ Public Class Calculation2D
         ' Same as JdgParallel with a slope tolerance of 0.02.
         Dim Result As Boolean
         Dim a1, a2 As Double
-        Dim LineSegObj As New PointType
-        Dim LineSegObj2 As New PointType
-        Dim Result2(3) As Double
 
         'X2,Y2,X4,Y4:ラインの終点座標
         'X1,Y1,X3,Y3:ラインの始点座標
@@ -4010,9 +3958,6 @@ Public Class Calculation2D
         ' 1000 and 1001 differ by about 0.000001 rad yet fail.
         Dim Result As Boolean
         Dim a1, a2 As Double
-        Dim LineSegObj As New PointType
-        Dim LineSegObj2 As New PointType
-        Dim Result2(3) As Double
 
         'X2,Y2,X4,Y4:ラインの終点座標
         'X1,Y1,X3,Y3:ラインの始点座標
