@@ -673,7 +673,6 @@ Public Class Calculation2D
         Dim bx, by As Double
         Dim V1(1) As Double
         Dim V2(1) As Double
-        '01
         i = 0
         For Each objV In AxisToVector(X0, Y0, X1, Y1)
             V1(i) = objV
@@ -682,7 +681,6 @@ Public Class Calculation2D
         ax = V1(0)
         ay = V1(1)
 
-        '02
         i = 0
         For Each objV In AxisToVector(X0, Y0, X2, Y2)
             V2(i) = objV
@@ -711,7 +709,6 @@ Public Class Calculation2D
         Dim bx, by As Double
         Dim V1(1) As Double
         Dim V2(1) As Double
-        '01
         i = 0
         For Each objV In AxisToVector(X0, Y0, X1, Y1)
             V1(i) = objV
@@ -720,7 +717,6 @@ Public Class Calculation2D
         ax = V1(0)
         ay = V1(1)
 
-        '02
         i = 0
         For Each objV In AxisToVector(X0, Y0, X2, Y2)
             V2(i) = objV
@@ -846,7 +842,6 @@ Public Class Calculation2D
         Dim V1(1) As Double
         Dim Result(1) As Double
         Dim ax, ay As Double
-        '01
         i = 0
         For Each objV In AxisToVector(X1, Y1, X2, Y2)
             V1(i) = objV
@@ -883,7 +878,6 @@ Public Class Calculation2D
 
         AdjustLineSegEdgC = New PointType
 
-        '01
         i = 0
         For Each objV In AxisToVector(X1, Y1, X2, Y2)
             V1(i) = objV
@@ -917,7 +911,6 @@ Public Class Calculation2D
         Dim V1(1) As Double
         Dim Result(1) As Double
         Dim ax, ay As Double
-        '01
         i = 0
         For Each objV In AxisToVector(X1, Y1, X2, Y2)
             V1(i) = objV
@@ -953,7 +946,6 @@ Public Class Calculation2D
 
         AdjustLineSegEdg2C = New PointType
 
-        '01
         i = 0
         For Each objV In AxisToVector(X1, Y1, X2, Y2)
             V1(i) = objV
@@ -992,7 +984,6 @@ Public Class Calculation2D
 
         CntX = (X1 + X2) / 2
         CntY = (Y1 + Y2) / 2
-        '01
         i = 0
         For Each objV In AxisToVector(X1, Y1, X2, Y2)
             vct(i) = objV
@@ -1350,10 +1341,8 @@ Public Class Calculation2D
             Result = False
         Else
             '同一直線でないなら次の計算を実施
-            'A-1-2-1
             ka = ((Y4 - Y3) * (X3 - X1) - (X4 - X3) * (Y3 - Y1)) / (
                 (X2 - X1) * (Y4 - Y3) - (Y2 - Y1) * (X4 - X3))
-            'A-1-2-2
             kb = ((Y2 - Y1) * (X3 - X1) - (X2 - X1) * (Y3 - Y1)) / (
                 (X2 - X1) * (Y4 - Y3) - (Y2 - Y1) * (X4 - X3))
 
@@ -1392,10 +1381,8 @@ Public Class Calculation2D
             Result = False
         Else
             '同一直線でないなら次の計算を実施
-            'A-1-2-1
             ka = ((Y4 - Y3) * (X3 - X1) - (X4 - X3) * (Y3 - Y1)) / (
                 (X2 - X1) * (Y4 - Y3) - (Y2 - Y1) * (X4 - X3))
-            'A-1-2-2
             kb = ((Y2 - Y1) * (X3 - X1) - (X2 - X1) * (Y3 - Y1)) / (
                 (X2 - X1) * (Y4 - Y3) - (Y2 - Y1) * (X4 - X3))
 
@@ -1510,10 +1497,8 @@ Public Class Calculation2D
             Else
 
 
-                'A-1-2-1
                 ka = ((Y4 - Y3) * (X3 - X1) - (X4 - X3) * (Y3 - Y1)) / (
                     (X2 - X1) * (Y4 - Y3) - (Y2 - Y1) * (X4 - X3))
-                'A-1-2-2
                 kb = ((Y2 - Y1) * (X3 - X1) - (X2 - X1) * (Y3 - Y1)) / (
                     (X2 - X1) * (Y4 - Y3) - (Y2 - Y1) * (X4 - X3))
 
@@ -1643,18 +1628,14 @@ Public Class Calculation2D
                 Math.Abs(X4 - X3) < 0.0001 And Math.Abs(Y4 - Y3) < 0.0001) Then
                 Result = False
             Else
-                'a-2-0
                 If Math.Abs(X2 - X1) < 0.0001 And Math.Abs(X4 - X3) < 0.0001 And Math.Abs(X3 - X1) < 0.0001 Then
-                    'A-1-1-1
                     Result = True
                 ElseIf Math.Abs(Y2 - Y1) < 0.0001 And Math.Abs(Y4 - Y3) < 0.0001 And Math.Abs(Y3 - Y1) < 0.0001 Then
-                    'A-1-1-2
                     Result = True
                 Else
 
                     '2線が平行状態
                     If Math.Abs((X2 - X1) * (Y4 - Y3) - (Y2 - Y1) * (X4 - X3)) < 0.0001 Then
-                        'A-1-2-1
                         a1 = (Y2 - Y1) / (X2 - X1)
                         a2 = (Y4 - Y3) / (X4 - X3)
                         b1 = Y1 - a1 * X1
@@ -1755,18 +1736,14 @@ Public Class Calculation2D
                 Math.Abs(X4 - X3) < 0.01 And Math.Abs(Y4 - Y3) < 0.01) Then
                 Result = False
             Else
-                'a-2-0
                 If Math.Abs(X2 - X1) < 0.01 And Math.Abs(X4 - X3) < 0.01 And Math.Abs(X3 - X1) < 0.01 Then
-                    'A-1-1-1
                     Result = True
                 ElseIf Math.Abs(Y2 - Y1) < 0.01 And Math.Abs(Y4 - Y3) < 0.01 And Math.Abs(Y3 - Y1) < 0.01 Then
-                    'A-1-1-2
                     Result = True
                 Else
 
                     '2線が平行状態
                     If Math.Abs((X2 - X1) * (Y4 - Y3) - (Y2 - Y1) * (X4 - X3)) < 0.01 Then
-                        'A-1-2-1
                         a1 = (Y2 - Y1) / (X2 - X1)
                         a2 = (Y4 - Y3) / (X4 - X3)
                         b1 = Y1 - a1 * X1
@@ -1843,12 +1820,9 @@ Public Class Calculation2D
             Math.Abs(X4 - X3) < 0.0001 And Math.Abs(Y4 - Y3) < 0.0001) Then
             Result = False
         Else
-            'a-2-0
             If Math.Abs(X2 - X1) < 0.0001 And Math.Abs(X4 - X3) < 0.0001 And Math.Abs(X3 - X1) < 0.0001 Then
-                'A-1-1-1
                 Result = True
             ElseIf Math.Abs((X2 - X1) * (Y4 - Y3) - (Y2 - Y1) * (X4 - X3)) < 0.0001 Then '2線が平行状態
-                'A-1-2-1
                 a1 = (Y2 - Y1) / (X2 - X1)
                 ' Parallel lines are compared by slope and intercept; intercepts within 0.0001
                 ' mean one line.
@@ -2070,10 +2044,8 @@ Public Class Calculation2D
         Else
 
             '同一直線でないなら次の計算を実施
-            'A-1-2-1
             a1 = ((pY2 - pY1) * (pX1 - X1) - (pX2 - pX1) * (pY1 - Y1)) / (
                 (X2 - X1) * (pY2 - pY1) - (Y2 - Y1) * (pX2 - pX1))
-            'A-1-2-2
             b1 = ((Y2 - Y1) * (pX1 - X1) - (X2 - X1) * (pY1 - Y1)) / (
                 (X2 - X1) * (pY2 - pY1) - (Y2 - Y1) * (pX2 - pX1))
         End If
@@ -2117,7 +2089,7 @@ Public Class Calculation2D
             ElseIf Math.Abs(Y4 - Y3) < 0.00001 And
                 Math.Abs(Y2 - Y1) < 0.00001 Then
             Else
-                'A-1-0_2点が重ならない
+                '2点が重ならない
                 If X2 - X1 = 0 And X4 - X3 <> 0 Then
                     c1 = (Y4 - Y3) / (X4 - X3)
                     ' The intercept is averaged over both ends; it equals Y3 - c1*X3 up to
@@ -2146,7 +2118,7 @@ Public Class Calculation2D
                         b1 = (Y1 + Y2 - a1 * (X1 + X2)) / 2
                         c1 = (Y4 - Y3) / (X4 - X3)
                         d1 = (Y3 + Y4 - c1 * (X3 + X4)) / 2
-                        '(例外４)傾き0で交差している
+                        '傾き0で交差している
 
                         If Math.Abs(a1 - c1) > 0 Then
                             ' Solves a1*x + b1 = c1*x + d1. Equal slopes skip this and leave P2
@@ -2155,7 +2127,6 @@ Public Class Calculation2D
                             X3 = (d1 - b1) / (a1 - c1)
                             Y2 = (a1 * d1 - c1 * b1) / (a1 - c1)
                             Y3 = (a1 * d1 - c1 * b1) / (a1 - c1)
-                            '(例外の例)
                         End If
                     End If
                 End If
@@ -2203,7 +2174,7 @@ Public Class Calculation2D
             ElseIf Math.Abs(Y4 - Y3) < 0.00001 And
                 Math.Abs(Y2 - Y1) < 0.00001 Then
             Else
-                'A-1-0_2点が重ならない
+                '2点が重ならない
                 If X2 - X1 = 0 And X4 - X3 <> 0 Then
                     c1 = (Y4 - Y3) / (X4 - X3)
                     d1 = (Y3 + Y4 - c1 * (X3 + X4)) / 2
@@ -2228,14 +2199,13 @@ Public Class Calculation2D
                         b1 = (Y1 + Y2 - a1 * (X1 + X2)) / 2
                         c1 = (Y4 - Y3) / (X4 - X3)
                         d1 = (Y3 + Y4 - c1 * (X3 + X4)) / 2
-                        '(例外４)傾き0で交差している
+                        '傾き0で交差している
 
                         If Math.Abs(a1 - c1) > 0 Then
                             X2 = (d1 - b1) / (a1 - c1)
                             X3 = (d1 - b1) / (a1 - c1)
                             Y2 = (a1 * d1 - c1 * b1) / (a1 - c1)
                             Y3 = (a1 * d1 - c1 * b1) / (a1 - c1)
-                            '(例外の例)
                         End If
                     End If
                 End If
@@ -2281,7 +2251,7 @@ Public Class Calculation2D
             ElseIf Math.Abs(Y4 - Y3) < 0.00001 And
                 Math.Abs(Y2 - Y1) < 0.00001 Then
             Else
-                'A-1-0_2点が重ならない
+                '2点が重ならない
                 If X2 - X1 = 0 And X4 - X3 <> 0 Then
                     c1 = (Y4 - Y3) / (X4 - X3)
                     d1 = (Y3 + Y4 - c1 * (X3 + X4)) / 2
@@ -2306,14 +2276,13 @@ Public Class Calculation2D
                         b1 = (Y1 + Y2 - a1 * (X1 + X2)) / 2
                         c1 = (Y4 - Y3) / (X4 - X3)
                         d1 = (Y3 + Y4 - c1 * (X3 + X4)) / 2
-                        '(例外４)傾き0で交差している
+                        '傾き0で交差している
 
                         If Math.Abs(a1 - c1) > 0 Then
                             X2 = (d1 - b1) / (a1 - c1)
                             X3 = (d1 - b1) / (a1 - c1)
                             Y2 = (a1 * d1 - c1 * b1) / (a1 - c1)
                             Y3 = (a1 * d1 - c1 * b1) / (a1 - c1)
-                            '(例外の例)
                         End If
                     End If
                 End If
@@ -2597,7 +2566,6 @@ Public Class Calculation2D
         Dim objV As Double
         Dim V2(1) As Double
         Dim Result(1) As Double
-        '01
         i = 0
         For Each objV In AxisToVector(X1, Y1, X2, Y2)
             V2(i) = objV
@@ -3408,8 +3376,6 @@ Public Class Calculation2D
 
         Else
 
-            'a-1-0
-            'A-1-1-4
             a1 = ((Y4 - Y3) / (X4 - X3))
             ' Slope-intercept form y = a1*x + b1. It needs X4 <> X3, which the vertical branches
             ' above take care of.
@@ -3442,9 +3408,7 @@ Public Class Calculation2D
                 y22 = a1 * x22 + b1
             End If
 
-            'D-0
             D = 1
-            'D-0-0
             If X3 < x11 And X4 < x11 Then
                 ' The first root is dropped when it lies outside P3-P4's x range, or when the
                 ' segment from the origin to it does not cross P1-P2. The second root is then
@@ -3456,7 +3420,6 @@ Public Class Calculation2D
             ElseIf JdgLineIntSec(X1, Y1, X2, Y2, 0, 0, x11, y11) = False Then
                 D = 2
             End If
-            'RR-0
             If D = 1 Then
                 Result(0) = x11
                 Result(1) = y11
@@ -3625,8 +3588,6 @@ Public Class Calculation2D
 
         Else
 
-            'a-1-0
-            'A-1-1-4
             a1 = ((Y4 - Y3) / (X4 - X3))
             b1 = Y3 - ((Y4 - Y3) / (X4 - X3)) * X3
             C = 1 + (a1 ^ 2)
@@ -3649,9 +3610,7 @@ Public Class Calculation2D
                 y22 = a1 * x22 + b1
             End If
 
-            'D-0
             D = 1
-            'D-0-0
             If X3 < x11 And X4 < x11 Then
                 D = 2
             ElseIf X3 > x11 And X4 > x11 Then
@@ -3660,7 +3619,6 @@ Public Class Calculation2D
             ElseIf JdgLineIntSec(X1, Y1, X2, Y2, 0, 0, x11, y11) = False Then
                 D = 2
             End If
-            'RR-0
             If D = 1 Then
                 Result(0) = x11
                 Result(1) = y11
@@ -3926,7 +3884,6 @@ Public Class Calculation2D
 
         Else
 
-            'a-1-0
             '傾き算出
             a1 = (Y2 - Y1) / (X2 - X1)
             a2 = (Y4 - Y3) / (X4 - X3)
@@ -3977,7 +3934,6 @@ Public Class Calculation2D
 
         Else
 
-            'a-1-0
             '傾き算出
             a1 = (Y2 - Y1) / (X2 - X1)
             a2 = (Y4 - Y3) / (X4 - X3)
@@ -4028,7 +3984,6 @@ Public Class Calculation2D
                 Flg1 = False
             End If
         Else
-            'a-1-0
             '傾き算出
             a1 = (Y2 - Y1) / (X2 - X1)
             a2 = (Y4 - Y3) / (X4 - X3)
