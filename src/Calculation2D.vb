@@ -567,29 +567,29 @@ Public Class Calculation2D
     ) As Single
         ' Direction code of P1→P2: 1 to 4 for the quadrants counterclockwise from upper right,
         ' halves for the axes between them (0.5 right, 1.5 up, 2.5 left, 3.5 down), 0 for
-        ' coincident points. The string literals are converted to Single.
+        ' coincident points.
         Dim LengthV, LengthH As Double
         Dim Result As Single
         LengthV = X2 - X1
         LengthH = Y2 - Y1
         If LengthV > 0 And LengthH > 0 Then '第一象限
-            Result = "1"
+            Result = 1
         ElseIf LengthV < 0 And LengthH > 0 Then '第二象限
-            Result = "2"
+            Result = 2
         ElseIf LengthV < 0 And LengthH < 0 Then '第三象限
-            Result = "3"
+            Result = 3
         ElseIf LengthV > 0 And LengthH < 0 Then '第四象限
-            Result = "4"
+            Result = 4
         ElseIf LengthV = 0 And LengthH = 0 Then '原点    
             Result = 0
         ElseIf LengthV > 0 And LengthH = 0 Then '右軸
-            Result = "0.5"
+            Result = 0.5
         ElseIf LengthV < 0 And LengthH = 0 Then '左軸
-            Result = "2.5"
+            Result = 2.5
         ElseIf LengthV = 0 And LengthH > 0 Then '上軸
-            Result = "1.5"
+            Result = 1.5
         ElseIf LengthV = 0 And LengthH < 0 Then '下軸
-            Result = "3.5"
+            Result = 3.5
         End If
         Return Result
     End Function
@@ -1208,22 +1208,20 @@ Public Class Calculation2D
         Result = 0.0
         ' The axis cases avoid dividing by zero. Coincident points reach this branch with y = 0
         ' and return 3π/2.
-        If Math.Abs(x) = 0.0F Then
-            If y > 0.0F Then Result = r * 0.5 Else Result = r * 1.5
-        ElseIf Math.Abs(y) = 0.0F Then
-            If x > 0.0F Then Result = 0.0 Else Result = r
+        If Math.Abs(x) = 0.0 Then
+            If y > 0.0 Then Result = r * 0.5 Else Result = r * 1.5
+        ElseIf Math.Abs(y) = 0.0 Then
+            If x > 0.0 Then Result = 0.0 Else Result = r
         Else
             ' Atan gives the reference angle and the branches place it in its quadrant. P1→P2 =
             ' (-1, 1): Abs(Atan(-1)) = π/4, second quadrant, result 3π/4.
             Result = Math.Abs(Math.Atan(y / x))
-            If x < 0.0F And y >= 0.0F Then
+            If x < 0.0 And y >= 0.0 Then
                 Result = r - Result
-            ElseIf x >= 0.0F And y < 0.0F Then
-                Result = 2.0F * r - Result
-            ElseIf x < 0.0F And y < 0.0F Then
+            ElseIf x >= 0.0 And y < 0.0 Then
+                Result = 2.0 * r - Result
+            ElseIf x < 0.0 And y < 0.0 Then
                 Result = Result + r
-            Else
-                Result = Result
             End If
 
         End If
@@ -1247,20 +1245,18 @@ Public Class Calculation2D
         ' 除算回避のため分割
         Dim Result As Double
         Result = 0.0
-        If Math.Abs(x) = 0.0F Then
-            If y > 0.0F Then Result = r * 0.5 Else Result = r * 1.5
-        ElseIf Math.Abs(y) = 0.0F Then
-            If x > 0.0F Then Result = 0.0 Else Result = r
+        If Math.Abs(x) = 0.0 Then
+            If y > 0.0 Then Result = r * 0.5 Else Result = r * 1.5
+        ElseIf Math.Abs(y) = 0.0 Then
+            If x > 0.0 Then Result = 0.0 Else Result = r
         Else
             Result = Math.Abs(Math.Atan(y / x))
-            If x < 0.0F And y >= 0.0F Then
+            If x < 0.0 And y >= 0.0 Then
                 Result = r - Result
-            ElseIf x >= 0.0F And y < 0.0F Then
-                Result = 2.0F * r - Result
-            ElseIf x < 0.0F And y < 0.0F Then
+            ElseIf x >= 0.0 And y < 0.0 Then
+                Result = 2.0 * r - Result
+            ElseIf x < 0.0 And y < 0.0 Then
                 Result = Result + r
-            Else
-                Result = Result
             End If
 
         End If
