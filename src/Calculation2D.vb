@@ -568,27 +568,27 @@ Public Class Calculation2D
         ' Direction code of P1→P2: 1 to 4 for the quadrants counterclockwise from upper right,
         ' halves for the axes between them (0.5 right, 1.5 up, 2.5 left, 3.5 down), 0 for
         ' coincident points.
-        Dim LengthV, LengthH As Double
+        Dim LengthX, LengthY As Double
         Dim Result As Single
-        LengthV = X2 - X1
-        LengthH = Y2 - Y1
-        If LengthV > 0 And LengthH > 0 Then '第一象限
+        LengthX = X2 - X1
+        LengthY = Y2 - Y1
+        If LengthX > 0 And LengthY > 0 Then '第一象限
             Result = 1
-        ElseIf LengthV < 0 And LengthH > 0 Then '第二象限
+        ElseIf LengthX < 0 And LengthY > 0 Then '第二象限
             Result = 2
-        ElseIf LengthV < 0 And LengthH < 0 Then '第三象限
+        ElseIf LengthX < 0 And LengthY < 0 Then '第三象限
             Result = 3
-        ElseIf LengthV > 0 And LengthH < 0 Then '第四象限
+        ElseIf LengthX > 0 And LengthY < 0 Then '第四象限
             Result = 4
-        ElseIf LengthV = 0 And LengthH = 0 Then '原点    
+        ElseIf LengthX = 0 And LengthY = 0 Then '原点    
             Result = 0
-        ElseIf LengthV > 0 And LengthH = 0 Then '右軸
+        ElseIf LengthX > 0 And LengthY = 0 Then '右軸
             Result = 0.5
-        ElseIf LengthV < 0 And LengthH = 0 Then '左軸
+        ElseIf LengthX < 0 And LengthY = 0 Then '左軸
             Result = 2.5
-        ElseIf LengthV = 0 And LengthH > 0 Then '上軸
+        ElseIf LengthX = 0 And LengthY > 0 Then '上軸
             Result = 1.5
-        ElseIf LengthV = 0 And LengthH < 0 Then '下軸
+        ElseIf LengthX = 0 And LengthY < 0 Then '下軸
             Result = 3.5
         End If
         Return Result
@@ -1086,13 +1086,13 @@ Public Class Calculation2D
     ) As Double
         ' Perpendicular distance from (pX1, pY1) to the infinite line through P1 and P2, not to
         ' the segment.
-        Dim oilen, len, cross As Double
+        Dim SegLen, len, cross As Double
 
 
-        oilen = Math.Sqrt((X2 - X1) ^ 2 + (Y2 - Y1) ^ 2)
+        SegLen = Math.Sqrt((X2 - X1) ^ 2 + (Y2 - Y1) ^ 2)
 
         'もし点p1とp2が一致している場合の処理を追記
-        If oilen <= 0.0001 Then
+        If SegLen <= 0.0001 Then
             ' Coincident ends: the distance to P1 is used instead.
             len = Math.Sqrt((pX1 - X1) ^ 2 + (pY1 - Y1) ^ 2)
             Return len
@@ -1105,7 +1105,7 @@ Public Class Calculation2D
         ' |cross| is twice the triangle's area, and dividing by the base gives its height. Point
         ' (0,5) and line (0,0)-(10,0) give cross = 50, length 10, distance 5; point (20,5) also
         ' gives 5.
-        len = Math.Abs(cross) / oilen
+        len = Math.Abs(cross) / SegLen
 
         Return len
 
@@ -1197,9 +1197,9 @@ Public Class Calculation2D
         ByVal Y2 As Double
     ) As Double
         ' Direction of P1→P2 from the +x axis, counterclockwise, in [0, 2π).
-        Dim r, x, y As Double
+        Dim pi, x, y As Double
 
-        r = Math.Atan(1) * 4
+        pi = Math.Atan(1) * 4
         x = X2 - X1
         y = Y2 - Y1
 
@@ -1209,19 +1209,19 @@ Public Class Calculation2D
         ' The axis cases avoid dividing by zero. Coincident points reach this branch with y = 0
         ' and return 3π/2.
         If Math.Abs(x) = 0.0 Then
-            If y > 0.0 Then Result = r * 0.5 Else Result = r * 1.5
+            If y > 0.0 Then Result = pi * 0.5 Else Result = pi * 1.5
         ElseIf Math.Abs(y) = 0.0 Then
-            If x > 0.0 Then Result = 0.0 Else Result = r
+            If x > 0.0 Then Result = 0.0 Else Result = pi
         Else
             ' Atan gives the reference angle and the branches place it in its quadrant. P1→P2 =
             ' (-1, 1): Abs(Atan(-1)) = π/4, second quadrant, result 3π/4.
             Result = Math.Abs(Math.Atan(y / x))
             If x < 0.0 And y >= 0.0 Then
-                Result = r - Result
+                Result = pi - Result
             ElseIf x >= 0.0 And y < 0.0 Then
-                Result = 2.0 * r - Result
+                Result = 2.0 * pi - Result
             ElseIf x < 0.0 And y < 0.0 Then
-                Result = Result + r
+                Result = Result + pi
             End If
 
         End If
@@ -1236,9 +1236,9 @@ Public Class Calculation2D
         ByVal Vct As VectorType
     ) As Double
         ' Same as SegAngfrmOrgn for a vector; the zero vector gives 3π/2.
-        Dim r, x, y As Double
+        Dim pi, x, y As Double
 
-        r = Math.Atan(1) * 4
+        pi = Math.Atan(1) * 4
         x = Vct.amtX
         y = Vct.amtY
 
@@ -1246,17 +1246,17 @@ Public Class Calculation2D
         Dim Result As Double
         Result = 0.0
         If Math.Abs(x) = 0.0 Then
-            If y > 0.0 Then Result = r * 0.5 Else Result = r * 1.5
+            If y > 0.0 Then Result = pi * 0.5 Else Result = pi * 1.5
         ElseIf Math.Abs(y) = 0.0 Then
-            If x > 0.0 Then Result = 0.0 Else Result = r
+            If x > 0.0 Then Result = 0.0 Else Result = pi
         Else
             Result = Math.Abs(Math.Atan(y / x))
             If x < 0.0 And y >= 0.0 Then
-                Result = r - Result
+                Result = pi - Result
             ElseIf x >= 0.0 And y < 0.0 Then
-                Result = 2.0 * r - Result
+                Result = 2.0 * pi - Result
             ElseIf x < 0.0 And y < 0.0 Then
-                Result = Result + r
+                Result = Result + pi
             End If
 
         End If
@@ -1273,8 +1273,8 @@ Public Class Calculation2D
 ) As Double()
         ' Returns a new array sorted ascending; the input is not changed. Duplicates are all kept
         ' because each index is used once, and empty input gives an empty array.
-        Dim i, j, maxj As Integer
-        Dim max, maxv As Double
+        Dim i, j, minj As Integer
+        Dim min, minv As Double
         Dim Dimen As Integer
         'フィルタ
         Dim Result As Double()
@@ -1285,25 +1285,25 @@ Public Class Calculation2D
 
         '小さい順にデータを入れていく
         For i = 0 To Dimen
-            max = Double.MaxValue
+            min = Double.MaxValue
             'チェックリストにないデータを調べる
             For j = 0 To Dimen
                 'チェックリストにあったら、なにもしない
                 If lstChk.Contains(j) Then
                 Else
                     '最小値を求める
-                    If Val(j) < max Then
-                        max = Val(j)
-                        maxv = Val(j)
-                        maxj = j
+                    If Val(j) < min Then
+                        min = Val(j)
+                        minv = Val(j)
+                        minj = j
                     Else
                     End If
                 End If
             Next
             ' The picked index is excluded from later passes. With List.Contains, the work grows
             ' with the cube of the length.
-            lstChk.Add(maxj)
-            Result(i) = maxv
+            lstChk.Add(minj)
+            Result(i) = minv
         Next
 
         lstChk.Clear()
@@ -2304,27 +2304,27 @@ Public Class Calculation2D
         ) As Double
 
         Dim Result As Double
-        Dim r, r1, r2 As Double
+        Dim pi, r1, r2 As Double
 
-        r = Math.Atan(1) * 4
+        pi = Math.Atan(1) * 4
 
         r1 = SegAngfrmOrgn(
             X1, Y1, X2, Y2)
         r2 = SegAngfrmOrgn(
             X3, Y3, X4, Y4)
 
-        If r1 + r > r * 2 Then
-            r1 = r1 + r - (r * 2)
+        If r1 + pi > pi * 2 Then
+            r1 = r1 + pi - (pi * 2)
         Else
-            r1 = r1 + r
+            r1 = r1 + pi
         End If
 
         If r2 - r1 > 0 Then
             Result = r2 - r1
-        ElseIf r2 - r1 > r * -2 Then
-            Result = r2 - r1 + (r * 2)
+        ElseIf r2 - r1 > pi * -2 Then
+            Result = r2 - r1 + (pi * 2)
         Else
-            Result = r2 - r1 + (r * 4)
+            Result = r2 - r1 + (pi * 4)
         End If
 
         Return Result
@@ -2591,7 +2591,7 @@ Public Class Calculation2D
     ) As Double()
         ' Moves segment P1-P2 by L to its right (the clockwise side of P1→P2, y up) and returns
         ' the new ends as X1, Y1, X2, Y2.
-        Dim Drection As Single
+        Dim Direction As Single
         Dim a1, r1, XXa, YYa As Double
         Dim Result(3) As Double
 
@@ -2611,46 +2611,46 @@ Public Class Calculation2D
         ' Example: (0,0)-(3,4) with L = 5 gives a1 = -0.75, cos = 0.8, sin = -0.6, so XXa = 4 and
         ' YYa = 3. Code 1 then gives (4,-3)-(7,1), a shift of (4,-3), which is the right normal of
         ' (3,4).
-        Drection = VecDirection(X1, Y1, X2, Y2)
+        Direction = VecDirection(X1, Y1, X2, Y2)
 
         ' The codes are halves, exact in Single, so the = comparisons hold. Coincident points
         ' (code 0) match no branch and come back unchanged.
-        If Drection = 0.5 Then   '右
+        If Direction = 0.5 Then   '右
             X1 = X1
             Y1 = Y1 - YYa
             X2 = X2
             Y2 = Y2 - YYa
-        ElseIf Drection = 1 Then   '右上
+        ElseIf Direction = 1 Then   '右上
             X1 = X1 + XXa
             Y1 = Y1 - YYa
             X2 = X2 + XXa
             Y2 = Y2 - YYa
-        ElseIf Drection = 1.5 Then   '上
+        ElseIf Direction = 1.5 Then   '上
             X1 = X1 + XXa
             Y1 = Y1
             X2 = X2 + XXa
             Y2 = Y2
-        ElseIf Drection = 2 Then   '左上
+        ElseIf Direction = 2 Then   '左上
             X1 = X1 + XXa
             Y1 = Y1 + YYa
             X2 = X2 + XXa
             Y2 = Y2 + YYa
-        ElseIf Drection = 2.5 Then   '左
+        ElseIf Direction = 2.5 Then   '左
             X1 = X1
             Y1 = Y1 + YYa
             X2 = X2
             Y2 = Y2 + YYa
-        ElseIf Drection = 3 Then   '左下
+        ElseIf Direction = 3 Then   '左下
             X1 = X1 - XXa
             Y1 = Y1 + YYa
             X2 = X2 - XXa
             Y2 = Y2 + YYa
-        ElseIf Drection = 3.5 Then   '下
+        ElseIf Direction = 3.5 Then   '下
             X1 = X1 - XXa
             Y1 = Y1
             X2 = X2 - XXa
             Y2 = Y2
-        ElseIf Drection = 4 Then   '右下
+        ElseIf Direction = 4 Then   '右下
             X1 = X1 - XXa
             Y1 = Y1 - YYa
             X2 = X2 - XXa
@@ -2674,7 +2674,7 @@ Public Class Calculation2D
         ' That line must be written (by MakeLine, or as LineIntRoundR does) right before the call.
         VecParaMoveRightC = New LineType
 
-        Dim Drection As Single
+        Dim Direction As Single
         Dim x1, y1, x2, y2, a, r, XXa, YYa As Double
 
         x1 = stLine.StPoint.ptX
@@ -2692,44 +2692,44 @@ Public Class Calculation2D
             YYa = Math.Abs(L * Math.Sin(r))
         End If
 
-        Drection = VecDirection(x1, y1, x2, y2)
+        Direction = VecDirection(x1, y1, x2, y2)
 
-        If Drection = 0.5 Then   '右
+        If Direction = 0.5 Then   '右
             x1 = x1
             y1 = y1 - YYa
             x2 = x2
             y2 = y2 - YYa
-        ElseIf Drection = 1 Then   '右上
+        ElseIf Direction = 1 Then   '右上
             x1 = x1 + XXa
             y1 = y1 - YYa
             x2 = x2 + XXa
             y2 = y2 - YYa
-        ElseIf Drection = 1.5 Then   '上
+        ElseIf Direction = 1.5 Then   '上
             x1 = x1 + XXa
             y1 = y1
             x2 = x2 + XXa
             y2 = y2
-        ElseIf Drection = 2 Then   '左上
+        ElseIf Direction = 2 Then   '左上
             x1 = x1 + XXa
             y1 = y1 + YYa
             x2 = x2 + XXa
             y2 = y2 + YYa
-        ElseIf Drection = 2.5 Then   '左
+        ElseIf Direction = 2.5 Then   '左
             x1 = x1
             y1 = y1 + YYa
             x2 = x2
             y2 = y2 + YYa
-        ElseIf Drection = 3 Then   '左下
+        ElseIf Direction = 3 Then   '左下
             x1 = x1 - XXa
             y1 = y1 + YYa
             x2 = x2 - XXa
             y2 = y2 + YYa
-        ElseIf Drection = 3.5 Then   '下
+        ElseIf Direction = 3.5 Then   '下
             x1 = x1 - XXa
             y1 = y1
             x2 = x2 - XXa
             y2 = y2
-        ElseIf Drection = 4 Then   '右下
+        ElseIf Direction = 4 Then   '右下
             x1 = x1 - XXa
             y1 = y1 - YYa
             x2 = x2 - XXa
@@ -2753,7 +2753,7 @@ Public Class Calculation2D
 ) As Double()
         ' Mirror of VecParaMoveRight: every shift is negated, moving the segment to its left side.
         ' (0,0)-(3,4) with L = 5 gives (-4,3)-(-1,7).
-        Dim Drection As Single
+        Dim Direction As Single
         Dim a1, r1, XXa, YYa As Double
         Dim Result(3) As Double
 
@@ -2767,44 +2767,44 @@ Public Class Calculation2D
             YYa = Math.Abs(L * Math.Sin(r1))
         End If
 
-        Drection = VecDirection(X1, Y1, X2, Y2)
+        Direction = VecDirection(X1, Y1, X2, Y2)
 
-        If Drection = 0.5 Then   '右
+        If Direction = 0.5 Then   '右
             X1 = X1
             Y1 = Y1 - YYa * -1
             X2 = X2
             Y2 = Y2 - YYa * -1
-        ElseIf Drection = 1 Then   '右上
+        ElseIf Direction = 1 Then   '右上
             X1 = X1 + XXa * -1
             Y1 = Y1 - YYa * -1
             X2 = X2 + XXa * -1
             Y2 = Y2 - YYa * -1
-        ElseIf Drection = 1.5 Then   '上
+        ElseIf Direction = 1.5 Then   '上
             X1 = X1 + XXa * -1
             Y1 = Y1
             X2 = X2 + XXa * -1
             Y2 = Y2
-        ElseIf Drection = 2 Then   '左上
+        ElseIf Direction = 2 Then   '左上
             X1 = X1 + XXa * -1
             Y1 = Y1 + YYa * -1
             X2 = X2 + XXa * -1
             Y2 = Y2 + YYa * -1
-        ElseIf Drection = 2.5 Then   '左
+        ElseIf Direction = 2.5 Then   '左
             X1 = X1
             Y1 = Y1 + YYa * -1
             X2 = X2
             Y2 = Y2 + YYa * -1
-        ElseIf Drection = 3 Then   '左下
+        ElseIf Direction = 3 Then   '左下
             X1 = X1 - XXa * -1
             Y1 = Y1 + YYa * -1
             X2 = X2 - XXa * -1
             Y2 = Y2 + YYa * -1
-        ElseIf Drection = 3.5 Then   '下
+        ElseIf Direction = 3.5 Then   '下
             X1 = X1 - XXa * -1
             Y1 = Y1
             X2 = X2 - XXa * -1
             Y2 = Y2
-        ElseIf Drection = 4 Then   '右下
+        ElseIf Direction = 4 Then   '右下
             X1 = X1 - XXa * -1
             Y1 = Y1 - YYa * -1
             X2 = X2 - XXa * -1
@@ -2827,7 +2827,7 @@ Public Class Calculation2D
         ' Reads its segment from stLine, like VecParaMoveRightC.
         VecParaMoveLeftC = New LineType
 
-        Dim Drection As Single
+        Dim Direction As Single
         Dim x1, y1, x2, y2, a, r, XXa, YYa As Double
 
         x1 = stLine.StPoint.ptX
@@ -2845,44 +2845,44 @@ Public Class Calculation2D
             YYa = Math.Abs(L * Math.Sin(r))
         End If
 
-        Drection = VecDirection(x1, y1, x2, y2)
+        Direction = VecDirection(x1, y1, x2, y2)
 
-        If Drection = 0.5 Then   '右
+        If Direction = 0.5 Then   '右
             x1 = x1
             y1 = y1 - YYa * -1
             x2 = x2
             y2 = y2 - YYa * -1
-        ElseIf Drection = 1 Then   '右上
+        ElseIf Direction = 1 Then   '右上
             x1 = x1 + XXa * -1
             y1 = y1 - YYa * -1
             x2 = x2 + XXa * -1
             y2 = y2 - YYa * -1
-        ElseIf Drection = 1.5 Then   '上
+        ElseIf Direction = 1.5 Then   '上
             x1 = x1 + XXa * -1
             y1 = y1
             x2 = x2 + XXa * -1
             y2 = y2
-        ElseIf Drection = 2 Then   '左上
+        ElseIf Direction = 2 Then   '左上
             x1 = x1 + XXa * -1
             y1 = y1 + YYa * -1
             x2 = x2 + XXa * -1
             y2 = y2 + YYa * -1
-        ElseIf Drection = 2.5 Then   '左
+        ElseIf Direction = 2.5 Then   '左
             x1 = x1
             y1 = y1 + YYa * -1
             x2 = x2
             y2 = y2 + YYa * -1
-        ElseIf Drection = 3 Then   '左下
+        ElseIf Direction = 3 Then   '左下
             x1 = x1 - XXa * -1
             y1 = y1 + YYa * -1
             x2 = x2 - XXa * -1
             y2 = y2 + YYa * -1
-        ElseIf Drection = 3.5 Then   '下
+        ElseIf Direction = 3.5 Then   '下
             x1 = x1 - XXa * -1
             y1 = y1
             x2 = x2 - XXa * -1
             y2 = y2
-        ElseIf Drection = 4 Then   '右下
+        ElseIf Direction = 4 Then   '右下
             x1 = x1 - XXa * -1
             y1 = y1 - YYa * -1
             x2 = x2 - XXa * -1
@@ -3339,18 +3339,17 @@ Public Class Calculation2D
             Result(1) = Y3
 
             Result(3) = Y3
-            ' VB names are not case sensitive, so A1 and B1 are the a1 and b1 declared above.
-            A1 = Math.Sqrt(Math.Abs(rd1 ^ 2 - Y3 ^ 2))
-            B1 = (Math.Sqrt(Math.Abs(rd1 ^ 2 - Y3 ^ 2))) * -1
+            a1 = Math.Sqrt(Math.Abs(rd1 ^ 2 - Y3 ^ 2))
+            b1 = (Math.Sqrt(Math.Abs(rd1 ^ 2 - Y3 ^ 2))) * -1
             If Math.Sqrt(Math.Abs(rd1 ^ 2 - Y3 ^ 2)) < k Then
                 Result(0) = 0
                 Result(2) = 0
-            ElseIf JdgLineIntSec(X1, Y1, X2, Y2, 0, 0, A1, Y3) Then
-                Result(0) = A1
-                Result(2) = A1
+            ElseIf JdgLineIntSec(X1, Y1, X2, Y2, 0, 0, a1, Y3) Then
+                Result(0) = a1
+                Result(2) = a1
             Else
-                Result(0) = B1
-                Result(2) = B1
+                Result(0) = b1
+                Result(2) = b1
             End If
 
         ElseIf Y4 = Y3 And Math.Abs(Y3) <= rd1 Then
@@ -3550,18 +3549,18 @@ Public Class Calculation2D
 
             Result(1) = Y3
             Result(3) = Y3
-            A1 = Math.Sqrt(Math.Abs(rd1 ^ 2 - Y3 ^ 2))
-            B1 = (Math.Sqrt(Math.Abs(rd1 ^ 2 - Y3 ^ 2))) * -1
+            a1 = Math.Sqrt(Math.Abs(rd1 ^ 2 - Y3 ^ 2))
+            b1 = (Math.Sqrt(Math.Abs(rd1 ^ 2 - Y3 ^ 2))) * -1
 
             If Math.Sqrt(Math.Abs(rd1 ^ 2 - Y3 ^ 2)) < k Then
                 Result(0) = 0
                 Result(2) = 0
-            ElseIf JdgLineIntSec(X1, Y1, X2, Y2, 0, 0, A1, Y3) Then
-                Result(0) = A1
-                Result(2) = A1
+            ElseIf JdgLineIntSec(X1, Y1, X2, Y2, 0, 0, a1, Y3) Then
+                Result(0) = a1
+                Result(2) = a1
             Else
-                Result(0) = B1
-                Result(2) = B1
+                Result(0) = b1
+                Result(2) = b1
             End If
 
         ElseIf Y4 = Y3 And Math.Abs(Y3) <= rd1 Then
@@ -3817,30 +3816,30 @@ Public Class Calculation2D
         ByVal r2 As Double
     ) As Boolean
         Dim Result As Boolean
-        Dim pai As Double
+        Dim pi As Double
 
-        pai = Math.Atan(1) * 4
+        pi = Math.Atan(1) * 4
         '同じ値ならTrue     
         Result = False
         ' True when r1 and r2 differ by 0, ±π or ±2π within 0.0001, so opposite directions count
         ' as the same angle.
         If Math.Abs(r1 - r2) < 0.0001 Then
             Result = True
-        ElseIf Math.Abs(r1 - r2 + pai) < 0.0001 Then
+        ElseIf Math.Abs(r1 - r2 + pi) < 0.0001 Then
             Result = True
-        ElseIf Math.Abs(r1 - r2 - pai) < 0.0001 Then
+        ElseIf Math.Abs(r1 - r2 - pi) < 0.0001 Then
             Result = True
-        ElseIf Math.Abs(r1 + pai - r2) < 0.0001 Then
+        ElseIf Math.Abs(r1 + pi - r2) < 0.0001 Then
             Result = True
-        ElseIf Math.Abs(r1 - pai - r2) < 0.0001 Then
+        ElseIf Math.Abs(r1 - pi - r2) < 0.0001 Then
             Result = True
-        ElseIf Math.Abs(r1 + pai - r2 + pai) < 0.0001 Then
+        ElseIf Math.Abs(r1 + pi - r2 + pi) < 0.0001 Then
             Result = True
-        ElseIf Math.Abs(r1 + pai - r2 - pai) < 0.0001 Then
+        ElseIf Math.Abs(r1 + pi - r2 - pi) < 0.0001 Then
             Result = True
-        ElseIf Math.Abs(r1 - pai - r2 + pai) < 0.0001 Then
+        ElseIf Math.Abs(r1 - pi - r2 + pi) < 0.0001 Then
             Result = True
-        ElseIf Math.Abs(r1 - pai - r2 - pai) < 0.0001 Then
+        ElseIf Math.Abs(r1 - pi - r2 - pi) < 0.0001 Then
             Result = True
         End If
 
@@ -3957,27 +3956,27 @@ Public Class Calculation2D
         ByVal Y4 As Double,
         ByVal Lng As Double
     ) As Double() 'Xx,Yx,Ex,Ey,角度
-        Dim Flg1 As Boolean
+        Dim IsParallel As Boolean
         Dim Result(4) As Double
         Dim PointX1, PointY1, a1, a2 As Double
-        Dim LineSegFlag3 As New Calculation2D.PointType
-        Dim LineSegFlag4 As New Calculation2D.PointType
-        Dim pai, r1, r2 As Double
+        Dim UnitVct1 As New PointType
+        Dim UnitVct2 As New PointType
+        Dim pi, r1, r2 As Double
 
-        pai = Math.Atan(1) * 4
+        pi = Math.Atan(1) * 4
         ' Same parallel test as JdgParallel: both vertical, or slopes within 0.0001.
         If X2 - X1 = 0 Then
             If X4 - X3 = 0 Then
-                Flg1 = True
+                IsParallel = True
             Else
-                Flg1 = False
+                IsParallel = False
             End If
 
         ElseIf X4 - X3 = 0 Then
             If X2 - X1 = 0 Then
-                Flg1 = True
+                IsParallel = True
             Else
-                Flg1 = False
+                IsParallel = False
             End If
         Else
             '傾き算出
@@ -3986,27 +3985,27 @@ Public Class Calculation2D
 
             '判定
             If Math.Abs(a1 - a2) <= 0.0001 Then
-                Flg1 = True
+                IsParallel = True
             Else
-                Flg1 = False
+                IsParallel = False
             End If
 
         End If
 
-        LineSegFlag3.ptX = AxisToUnitC(X1, Y1, X2, Y2).amtX
-        LineSegFlag3.ptY = AxisToUnitC(X1, Y1, X2, Y2).amtY
+        UnitVct1.ptX = AxisToUnitC(X1, Y1, X2, Y2).amtX
+        UnitVct1.ptY = AxisToUnitC(X1, Y1, X2, Y2).amtY
 
-        LineSegFlag4.ptX = AxisToUnitC(X3, Y3, X4, Y4).amtX
-        LineSegFlag4.ptY = AxisToUnitC(X3, Y3, X4, Y4).amtY
+        UnitVct2.ptX = AxisToUnitC(X3, Y3, X4, Y4).amtX
+        UnitVct2.ptY = AxisToUnitC(X3, Y3, X4, Y4).amtY
 
-        If Flg1 = True Then
+        If IsParallel = True Then
             '同じベクタ
-            If Math.Abs(LineSegFlag3.ptX - LineSegFlag4.ptX) < 0.0001 And Math.Abs(LineSegFlag3.ptY - LineSegFlag4.ptY) < 0.0001 Then
+            If Math.Abs(UnitVct1.ptX - UnitVct2.ptX) < 0.0001 And Math.Abs(UnitVct1.ptY - UnitVct2.ptY) < 0.0001 Then
                 Result(0) = (X1 + X3) / 2
                 Result(1) = (Y1 + Y3) / 2
-                Result(2) = (X1 + X3) / 2 + Lng * LineSegFlag3.ptX
-                Result(3) = (Y1 + Y3) / 2 + Lng * LineSegFlag3.ptY
-                Result(4) = pai
+                Result(2) = (X1 + X3) / 2 + Lng * UnitVct1.ptX
+                Result(3) = (Y1 + Y3) / 2 + Lng * UnitVct1.ptY
+                Result(4) = pi
 
                 Return Result
             End If
@@ -4015,7 +4014,7 @@ Public Class Calculation2D
                 Result(1) = Y1 + Lng / 2 * NormalVectorRC(AxisToUnitC(X1, Y1, X2, Y2)).amtY * -1
                 Result(2) = X1 + Lng / 2 * NormalVectorRC(AxisToUnitC(X1, Y1, X2, Y2)).amtX
                 Result(3) = Y1 + Lng / 2 * NormalVectorRC(AxisToUnitC(X1, Y1, X2, Y2)).amtY
-                Result(4) = pai * 2
+                Result(4) = pi * 2
             End If
 
             '平行ラインの場合
@@ -4032,12 +4031,12 @@ Public Class Calculation2D
 
 
             '平行じゃない場合
-            If r1 < pai Then
-                r2 = (pai - r1) / 2
+            If r1 < pi Then
+                r2 = (pi - r1) / 2
 
                 ' Uses the public Vector property as scratch; its previous value is lost.
-                Vector.amtX = LineSegFlag3.ptX
-                Vector.amtY = LineSegFlag3.ptY
+                Vector.amtX = UnitVct1.ptX
+                Vector.amtY = UnitVct1.ptY
 
                 Result(0) = PointX1
                 Result(1) = PointY1
@@ -4045,11 +4044,11 @@ Public Class Calculation2D
                 Result(3) = PointY1 + Lng * VctRotationWC(Vector, r2).amtY
                 Result(4) = r2
 
-            ElseIf r1 > pai Then
-                r2 = (r1 - pai) / 2
+            ElseIf r1 > pi Then
+                r2 = (r1 - pi) / 2
 
-                Vector.amtX = LineSegFlag3.ptX
-                Vector.amtY = LineSegFlag3.ptY
+                Vector.amtX = UnitVct1.ptX
+                Vector.amtY = UnitVct1.ptY
 
                 Result(0) = PointX1
                 Result(1) = PointY1
