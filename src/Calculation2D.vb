@@ -4077,10 +4077,9 @@ Public Class Calculation2D
         Dim myobj As Object
         Dim LineSeg1(3) As Double
         Dim LineSeg2(3) As Double
-        Dim maxPoint As Single
-        Dim maxLng, maxSize, maxSize2 As Double
+        Dim OffsetLng, OffsetArea, BaseArea As Double
         ' Offset length; every edge is moved by this same amount.
-        maxLng = 1000 '1000mm拡張（平行移動１リニアとオフセット率によってもっと短くても大丈夫）
+        OffsetLng = 1000 '1000mm拡張（平行移動１リニアとオフセット率によってもっと短くても大丈夫）
 
         'バインドmaxLine算出
         Dim MyTestLine As New LineType2(BoundNm)
@@ -4103,7 +4102,7 @@ Public Class Calculation2D
         Dim Points(P2 - 1) As Integer
 
         '元となる面積
-        maxSize2 = Math.Abs(AreaCalC(MyTestLine, BoundNm) / 1000000)
+        BaseArea = Math.Abs(AreaCalC(MyTestLine, BoundNm) / 1000000)
 
         ' Edge i - 1 is paired with edge i. The last pass (i = P2) pairs the last edge with edge 0
         ' so the outline closes.
@@ -4112,10 +4111,9 @@ Public Class Calculation2D
             y1 = MyTestLine.Y1(i - 1)
             x2 = MyTestLine.X2(i - 1)
             y2 = MyTestLine.Y2(i - 1)
-            maxPoint = maxLng
             j = 0
             For Each myobj In VecParaMoveRight(
-                               x1, y1, x2, y2, maxPoint)
+                               x1, y1, x2, y2, OffsetLng)
                 LineSeg1(j) = myobj
                 j = j + 1
 
@@ -4137,7 +4135,7 @@ Public Class Calculation2D
                 ' Gives a fresh zeroed buffer before the next offset edge is read into it.
                 ReDim LineSeg1(3)
                 For Each myobj In VecParaMoveRight(
-                                   x3, y3, x4, y4, maxPoint)
+                                   x3, y3, x4, y4, OffsetLng)
                     LineSeg1(m) = myobj
                     m = m + 1
 
@@ -4188,7 +4186,7 @@ Public Class Calculation2D
                 m = 0
                 ReDim LineSeg1(3)
                 For Each myobj In VecParaMoveRight(
-                               x3, y3, x4, y4, maxPoint)
+                               x3, y3, x4, y4, OffsetLng)
                     LineSeg1(m) = myobj
                     m = m + 1
 
@@ -4254,11 +4252,11 @@ Public Class Calculation2D
 
         ' Both areas are divided by 1,000,000, which does not change the comparison; with
         ' millimetre coordinates the values read as square metres.
-        maxSize = Math.Abs(AreaCalC(
+        OffsetArea = Math.Abs(AreaCalC(
          NewLine, P2 - o)) / 1000000
         ' True only when the offset outline keeps a non-zero area and is smaller than the
         ' original, whatever the winding, since both areas are taken as absolute values.
-        If maxSize > 0 And maxSize2 > maxSize Then
+        If OffsetArea > 0 And BaseArea > OffsetArea Then
             Result = True
         Else
             Result = False
